@@ -88,6 +88,8 @@ Module Onsei_Module1
             ' and index 4 its setting text.
             GyouSuu = UBound(Form1.sinDatas, 2)
             For MojisuGyou = startGyo To GyouSuu
+                'Formの停止ボタン押された又は中止ボタン押された
+                If stopFlug = True Then Exit For
                 '１行位置は一番上
                 Form1.ListView1.EnsureVisible(MojisuGyou)
                 '前行背景色戻す
@@ -123,8 +125,6 @@ Module Onsei_Module1
                     End If
                 End If
 
-                'Formの停止ボタン押された又は中止ボタン押された
-                If stopFlug = True Then Exit For
                 Select Case Form1.sinDatas(0, MojisuGyou)
                     Case PatenCode1
                         '音声生成
