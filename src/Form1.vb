@@ -89,7 +89,7 @@ Public Class Form1
             Case "10回数"
                 s_HatuseiKai(CInt(SetteiData(0)), CInt(SetteiData(1)), CInt(SetteiData(2)))
             Case "20言葉"
-                s_sakusei20(SetteiData(0), 1, CInt(Val(SetteiData(1))))
+                s_sakusei20(SetteiData(0), 1, CInt(Val(If(SetteiData.Length > 1, SetteiData(1), ""))))
             Case "30無音"
                 Exit Sub
             Case Else

@@ -53,6 +53,7 @@ Partial Class Form2
         'ListView1
         '
         Me.ListView1.Location = New System.Drawing.Point(12, 12)
+        Me.ListView1.MultiSelect = False
         Me.ListView1.Name = "ListView1"
         Me.ListView1.Size = New System.Drawing.Size(152, 212)
         Me.ListView1.TabIndex = 2

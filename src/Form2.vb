@@ -43,8 +43,8 @@ Public Class Form2
             MessageBox.Show("ファイルを選択してからボタンを押してください")
         Else
 
-            ' myList must hold exactly one index here, because Short.Parse reads a single number.
-            ' With two rows selected it holds text like "0,2", which is not one number.
+            ' myList holds exactly one index here, because the list allows only one selected row
+            ' and Short.Parse reads a single number.
             Form1.openFilename = ListView1.Items(Short.Parse(myList)).SubItems(1).Text
             Form1.s_Fileopen(Form1.openFilename)
             Form1.dataSaveFlug = False
@@ -76,10 +76,10 @@ Public Class Form2
             Dim sw As StreamReader = Nothing
             sw = New StreamReader(Filename, System.Text.Encoding.GetEncoding("shift_jis"))
 
-            SSplit = sw.ReadLine.Split(New Char() {"#"c})
-            ' The header line is split on "#", and its third field must be "ktaisou". A first line
-            ' with fewer than two "#" has no third field.
-            head = SSplit(2)
+            SSplit = If(sw.ReadLine, "").Split(New Char() {"#"c})
+            ' The header line is split on "#", and its third field must be "ktaisou". An empty file
+            ' or a first line with fewer than two "#" has no third field, and is refused too.
+            If SSplit.Length > 2 Then head = SSplit(2)
             '終了処理
             If sw IsNot Nothing Then
                 ' The reader is closed before the header check, so an early exit does not leave

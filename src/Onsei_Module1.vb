@@ -155,7 +155,7 @@ Module Onsei_Module1
                         arry = kotoba.Split("/"c)
                         ' A phrase row is "text/rate". Val turns a missing or non-numeric rate
                         ' into 0.
-                        synth.Rate = CInt(Val(arry(1)))
+                        synth.Rate = CInt(Val(If(arry.Length > 1, arry(1), "")))
                         synth.Speak(arry(0))
                         My.Application.DoEvents()
                     Case PatenCode3
@@ -182,8 +182,8 @@ Module Onsei_Module1
             Form1.TextBox3.Text = Format(sw_.ElapsedMilliseconds / 1000 / 60, "f2") & "分"
 
         Catch ex As Exception
-            ' Any exception ends the run and shows only this message.
-            MessageBox.Show("重要：ダウンロードしたファイル削除や他に移動しないでくたさい。")
+            ' Any exception ends the run and shows its message with this note.
+            MessageBox.Show(ex.Message & vbCrLf & "重要：ダウンロードしたファイル削除や他に移動しないでくたさい。")
 
         End Try
     End Sub

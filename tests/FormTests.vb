@@ -84,6 +84,14 @@ Public Class FormTests
             Assert.Equal(2, .ListView1.Items.Count)
             Assert.Equal("20言葉", .ListView1.Items(1).Text)
         End With
+        ' A second file clicked in the list leaves only that one selected.
+        File.Move(WriteTaisou("b.txt", "50特別#あいさつ#説明#0#おはよう"), folder & "/taisou/data/b.txt")
+        MyProject.Forms.Form1.Button1.PerformClick()
+        For Each item As ListViewItem In MyProject.Forms.Form2.ListView1.Items.Cast(Of ListViewItem)().OrderBy(Function(i) i.Text)
+            item.Selected = True
+        Next
+        MyProject.Forms.Form2.Button1.PerformClick()
+        Assert.EndsWith("b.txt", MyProject.Forms.Form1.openFilename)
     End Sub
 
     <Fact>
@@ -108,15 +116,15 @@ Public Class FormTests
         Assert.Equal(File.ReadAllBytes(folder & "/taisou/data/a.txt"), File.ReadAllBytes(folder & "/out.txt"))
     End Sub
 
-    ' Counts are 1-based at the row's rate, a phrase's missing rate is 0, silence is in seconds and
-    ' any other row is spoken whole at Speed_N.
+    ' Counts are 1-based at the row's rate, a phrase's empty or missing rate is 0, silence is in
+    ' seconds and any other row is spoken whole at Speed_N.
     <Fact>
     Public Sub Play_reads_each_row_by_its_type()
-        Open("a.txt", "10回数#数える#説明#0#2/4/3", "20言葉#パタカラ#説明#0#パタカラ/", "30無音#休み#説明#0#0.5", "50特別#あいさつ#説明#0#おはよう")
+        Open("a.txt", "10回数#数える#説明#0#2/4/3", "20言葉#パタカラ#説明#0#パタカラ/", "20言葉#ルル#説明#0#ルル", "30無音#休み#説明#0#0.5", "50特別#あいさつ#説明#0#おはよう")
         Dim clock As Stopwatch = Stopwatch.StartNew()
         MyProject.Forms.Form1.Button2.PerformClick()
         Assert.Equal({"rate=3 volume=100 text=ニーイ", "rate=3 volume=100 text=サーン", "rate=3 volume=100 text=シーイ",
-                      "rate=0 volume=100 text=パタカラ", "rate=-2 volume=100 text=おはよう"}, Spoken())
+                      "rate=0 volume=100 text=パタカラ", "rate=0 volume=100 text=ルル", "rate=-2 volume=100 text=おはよう"}, Spoken())
         Assert.True(clock.ElapsedMilliseconds >= 500)
         Assert.Matches("^\d+\.\d\d分$", MyProject.Forms.Form1.TextBox3.Text)
         Assert.Contains("AxWindowsMediaPlayer: play", output.ToString())
@@ -142,12 +150,16 @@ Public Class FormTests
 
     <Fact>
     Public Sub Preview_speaks_the_selected_row_and_writes_its_time()
-        Open("a.txt", "10回数#数える#説明#99#1/3/0")
+        Open("a.txt", "10回数#数える#説明#99#1/3/0", "20言葉#パタカラ#説明#0#パタカラ")
         MyProject.Forms.Form1.ListView1.Items(0).Selected = True
         MyProject.Forms.Form1.Button4.PerformClick()
         Assert.Equal({"rate=0 volume=100 text=イーチ", "rate=0 volume=100 text=ニーイ", "rate=0 volume=100 text=サーン"}, Spoken())
         Assert.Equal(myTime.ToString(), MyProject.Forms.Form1.sinDatas(3, 0))
         Assert.Equal(myTime.ToString(), MyProject.Forms.Form1.ListView1.Items(0).SubItems(3).Text)
+        ' A phrase without its rate is spoken at rate 0.
+        MyProject.Forms.Form1.ListView1.Items(1).Selected = True
+        MyProject.Forms.Form1.Button4.PerformClick()
+        Assert.Equal("rate=0 volume=100 text=パタカラ", Spoken().Last())
     End Sub
 
     <Fact>
@@ -181,6 +193,12 @@ Public Class FormTests
         File.WriteAllText(source, "口腔体操#1#other" & vbCrLf)
         MyProject.Forms.Form1.Button1.PerformClick()
         Dim seen As List(Of String) = Answer(source, "")
+        MyProject.Forms.Form2.Button3.PerformClick()
+        Assert.Equal({"DialogForm", "MessageBoxForm"}, seen)
+        Assert.False(File.Exists(folder & "/taisou/data/in.txt"))
+        ' A first line with no "#" is refused the same way.
+        File.WriteAllText(source, "口腔体操" & vbCrLf)
+        seen = Answer(source, "")
         MyProject.Forms.Form2.Button3.PerformClick()
         Assert.Equal({"DialogForm", "MessageBoxForm"}, seen)
         Assert.False(File.Exists(folder & "/taisou/data/in.txt"))
