@@ -34,6 +34,7 @@ Public Class Form1
         Dim SSplit() As String
         ReDim sinDatas(4, lines.Length - 2)
         ListView1.Items.Clear()
+        Gyoselected = ""
 
         For i As Integer = 1 To lines.Length - 1
             SSplit = lines(i).Split(New Char() {"#"c})

@@ -84,7 +84,9 @@ Public Class FormTests
             Assert.Equal(2, .ListView1.Items.Count)
             Assert.Equal("20言葉", .ListView1.Items(1).Text)
         End With
-        ' A second file clicked in the list leaves only that one selected.
+        ' A second file clicked in the list leaves only that one selected. The row selected in the first
+        ' file is not kept.
+        MyProject.Forms.Form1.ListView1.Items(1).Selected = True
         File.Move(WriteTaisou("b.txt", "50特別#あいさつ#説明#0#おはよう"), folder & "/taisou/data/b.txt")
         MyProject.Forms.Form1.Button1.PerformClick()
         For Each item As ListViewItem In MyProject.Forms.Form2.ListView1.Items.Cast(Of ListViewItem)().OrderBy(Function(i) i.Text)
@@ -92,6 +94,7 @@ Public Class FormTests
         Next
         MyProject.Forms.Form2.Button1.PerformClick()
         Assert.EndsWith("b.txt", MyProject.Forms.Form1.openFilename)
+        Assert.Equal("", MyProject.Forms.Form1.Gyoselected)
     End Sub
 
     <Fact>
