@@ -8,7 +8,12 @@ Public Class Form1
     '体操データ (項目, 行) 項目：0種類 1名称 2説明 3時間 4設定
     Public sinDatas(,) As String
     '選択行 (未選択は"")
-    Public Gyoselected As String = ""
+    Public ReadOnly Property Gyoselected As String
+        Get
+            If ListView1.SelectedIndices.Count = 0 Then Return ""
+            Return ListView1.SelectedIndices(0).ToString
+        End Get
+    End Property
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
@@ -34,7 +39,6 @@ Public Class Form1
         Dim SSplit() As String
         ReDim sinDatas(4, lines.Length - 2)
         ListView1.Items.Clear()
-        Gyoselected = ""
 
         For i As Integer = 1 To lines.Length - 1
             SSplit = lines(i).Split(New Char() {"#"c})
@@ -45,14 +49,6 @@ Public Class Form1
             ListView1.Items.Add(New ListViewItem(SSplit))
         Next
 
-    End Sub
-
-    Private Sub ListView1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView1.SelectedIndexChanged
-        If ListView1.SelectedIndices.Count = 0 Then
-            Gyoselected = ""
-        Else
-            Gyoselected = ListView1.SelectedIndices(0).ToString
-        End If
     End Sub
 
     '開く
