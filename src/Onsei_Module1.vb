@@ -72,12 +72,12 @@ Module Onsei_Module1
                                 "ジューウ"
                                 }
             '再生前処理
-            Dim pPe As Double ' Media再生場所
-            Dim pUp As Integer ' Media秒数
+            Dim SaiseiBasho As Double ' Media再生場所
+            Dim MediaByosu As Integer ' Media秒数
             Dim Kakunin As String
             Kakunin = Form1.AxWindowsMediaPlayer1.status
             '処理時間開始
-            Dim MojisuGyou, Index, Selection, idx As Integer
+            Dim Gyou, ari_Start, ari_End, idx As Integer
             Dim SetteiData() As String
             Dim arry() As String
             '開始処理行表示変更
@@ -87,19 +87,19 @@ Module Onsei_Module1
             ' The second dimension indexes rows; index 0 of the first dimension is the row type
             ' and index 4 its setting text.
             GyouSuu = UBound(Form1.sinDatas, 2)
-            For MojisuGyou = startGyo To GyouSuu
+            For Gyou = startGyo To GyouSuu
                 'Formの停止ボタン押された又は中止ボタン押された
                 If stopFlug = True Then Exit For
                 '１行位置は一番上
-                Form1.ListView1.EnsureVisible(MojisuGyou)
+                Form1.ListView1.EnsureVisible(Gyou)
                 '前行背景色戻す
-                If MojisuGyou > 0 Then
+                If Gyou > 0 Then
                     ' Only the row just read is reset to white, so only one row stays green. Row 0
                     ' has no previous row.
-                    Form1.ListView1.Items(MojisuGyou - 1).BackColor = Color.White
+                    Form1.ListView1.Items(Gyou - 1).BackColor = Color.White
                 End If
 
-                Form1.ListView1.Items(MojisuGyou).BackColor = Color.LimeGreen
+                Form1.ListView1.Items(Gyou).BackColor = Color.LimeGreen
                 ' The selected row is painted after the green current row, so its blue wins when
                 ' both are the same row.
                 If Form1.Gyoselected <> "" Then
@@ -116,28 +116,28 @@ Module Onsei_Module1
                 If Kakunin <> "" Then
                     '行の再生時間と現在の再生時間
 
-                    pUp = Form1.AxWindowsMediaPlayer1.currentMedia.duration
-                    pPe = Form1.AxWindowsMediaPlayer1.Ctlcontrols.currentPosition
+                    MediaByosu = Form1.AxWindowsMediaPlayer1.currentMedia.duration
+                    SaiseiBasho = Form1.AxWindowsMediaPlayer1.Ctlcontrols.currentPosition
                     ' 再生場所が行の再生時間を越えないようにする
-                    If pUp < (pPe + 2) Then
+                    If MediaByosu < (SaiseiBasho + 2) Then
                         Form1.AxWindowsMediaPlayer1.Ctlcontrols.stop()
                         Form1.AxWindowsMediaPlayer1.Ctlcontrols.play()
                     End If
                 End If
 
-                Select Case Form1.sinDatas(0, MojisuGyou)
+                Select Case Form1.sinDatas(0, Gyou)
                     Case PatenCode1
                         '音声生成
-                        Settei_ = Form1.sinDatas(4, MojisuGyou)
+                        Settei_ = Form1.sinDatas(4, Gyou)
                         ' A count row's setting is "start/end/rate" with 1-based counts, so
                         ' "1/3/0" speaks イーチ, ニーイ and サーン at rate 0; start and end must lie within
                         ' 1 to 10.
                         SetteiData = Settei_.Split("/"c)
                         '設定速度
                         synth.Rate = CInt(SetteiData(2))
-                        Index = CInt(SetteiData(0)) - 1
-                        Selection = CInt(SetteiData(1)) - 1
-                        For idx = Index To Selection
+                        ari_Start = CInt(SetteiData(0)) - 1
+                        ari_End = CInt(SetteiData(1)) - 1
+                        For idx = ari_Start To ari_End
                             synth.Speak(ari(idx)) 'ゲーム数読み上げ
                             Kakunin = Form1.AxWindowsMediaPlayer1.status
                             If Kakunin = "停止" Then
@@ -150,7 +150,7 @@ Module Onsei_Module1
                             If stopFlug = True Then Exit For
                         Next
                     Case PatenCode2
-                        kotoba = Form1.sinDatas(4, MojisuGyou)
+                        kotoba = Form1.sinDatas(4, Gyou)
 
                         arry = kotoba.Split("/"c)
                         ' A phrase row is "text/rate". Val turns a missing or non-numeric rate
@@ -162,17 +162,17 @@ Module Onsei_Module1
                         My.Application.DoEvents()
                         ' The value is in seconds: "1.5" gives 1500 ms. Text Val cannot read gives
                         ' 0, so no pause.
-                        Thread.Sleep(CInt(Val(Form1.sinDatas(4, MojisuGyou)) * 1000))
+                        Thread.Sleep(CInt(Val(Form1.sinDatas(4, Gyou)) * 1000))
                         My.Application.DoEvents()
                     Case Else
                         ' Any other row type is spoken whole at the default rate Speed_N.
                         synth.Rate = Speed_N
-                        synth.Speak(Form1.sinDatas(4, MojisuGyou))
+                        synth.Speak(Form1.sinDatas(4, Gyou))
                         My.Application.DoEvents()
                 End Select
                 ' Minutes with two decimals: 90000 ms shows as "1.50分".
                 Form1.TextBox3.Text = Format(sw_.ElapsedMilliseconds / 1000 / 60, "f2") & "分"
-            Next MojisuGyou
+            Next Gyou
             '処理時間終了
             synth.Dispose()
             ' Cleared after the loop so the next run does not stop at once.
@@ -188,16 +188,16 @@ Module Onsei_Module1
         End Try
     End Sub
     ''' <summary>
-    ''' Speaks the counts Kaisi to siyuryo (1 to 10) at rate Jikan. It stores the elapsed seconds
+    ''' Speaks the counts Kaisi to siyuryo (1 to 10) at rate Sokudo. It stores the elapsed seconds
     ''' with one decimal in myTime: 2345 ms gives 2.3.
     ''' </summary>
-    Public Sub s_HatuseiKai(ByVal Kaisi As Integer, ByVal siyuryo As Integer, ByVal Jikan As Integer)
+    Public Sub s_HatuseiKai(ByVal Kaisi As Integer, ByVal siyuryo As Integer, ByVal Sokudo As Integer)
 
         Dim sw_ As New Stopwatch()
         sw_.Reset()
         sw_.Start()
         Dim synth As New System.Speech.Synthesis.SpeechSynthesizer()
-        synth.Rate = Jikan
+        synth.Rate = Sokudo
         synth.Volume = 100
         synth.SelectVoice(Form1.ComboBox2.Text)
         Dim ari() As String = New String() {
