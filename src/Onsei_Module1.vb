@@ -20,8 +20,6 @@ Module Onsei_Module1
         'インストール済みの音声合成エンジンおよび音声を調査
         Dim synth As New System.Speech.Synthesis.SpeechSynthesizer()
         '音声一覧を取得
-        Dim ary_installedVoice As New ArrayList
-
         For Each vi_ As System.Speech.Synthesis.InstalledVoice In synth.GetInstalledVoices()
             Form1.ComboBox2.Items.Add(vi_.VoiceInfo.Name)
             ' Every voice is listed, but the first ja-JP voice is picked only while nothing is
@@ -40,7 +38,7 @@ Module Onsei_Module1
         synth.Dispose()
     End Sub
 
-    Public Sub s_Saisei(ByVal intstartGyo As Integer)
+    Public Sub s_Saisei(ByVal startGyo As Integer)
         Try
             '音声の選定
             Form1.TextBox3.Text = ""
@@ -81,8 +79,7 @@ Module Onsei_Module1
             Dim SetteiData() As String
             Dim arry() As String
             '開始処理行表示変更
-            Dim startGyo, GyouSuu As Integer
-            startGyo = intstartGyo
+            Dim GyouSuu As Integer
 
             ' The second dimension indexes rows; index 0 of the first dimension is the row type
             ' and index 4 its setting text.
@@ -228,9 +225,7 @@ Module Onsei_Module1
         synth.Dispose()
 
         sw_.Stop()
-        Dim Time As Integer
-        Time = sw_.ElapsedMilliseconds
-        myTime = Format(Time / 1000, "f1")
+        myTime = Format(sw_.ElapsedMilliseconds / 1000, "f1")
     End Sub
     '言葉
     Public Sub s_sakusei20(ByVal kotoba As String, ByVal kosuu As Integer, ByVal Sokudo As Integer)
@@ -248,9 +243,7 @@ Module Onsei_Module1
         synth.Dispose()
 
         sw_.Stop()
-        Dim Time As Integer
-        Time = sw_.ElapsedMilliseconds
-        myTime = Format(Time / 1000, "f1")
+        myTime = Format(sw_.ElapsedMilliseconds / 1000, "f1")
 
     End Sub
     '20特別スピード
@@ -270,9 +263,7 @@ Module Onsei_Module1
         synth.Dispose()
 
         sw_.Stop()
-        Dim Time As Integer
-        Time = sw_.ElapsedMilliseconds
-        myTime = Format(Time / 1000, "f1")
+        myTime = Format(sw_.ElapsedMilliseconds / 1000, "f1")
 
     End Sub
 
