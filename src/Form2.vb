@@ -73,19 +73,19 @@ Public Class Form2
         Dim head As String = ""
         If dr = System.Windows.Forms.DialogResult.OK Then
             Filename = OpenFileDialog1.FileName
-            Dim sw As StreamReader = Nothing
-            sw = New StreamReader(Filename, System.Text.Encoding.GetEncoding("shift_jis"))
+            Dim sr As StreamReader = Nothing
+            sr = New StreamReader(Filename, System.Text.Encoding.GetEncoding("shift_jis"))
 
-            SSplit = If(sw.ReadLine, "").Split(New Char() {"#"c})
+            SSplit = If(sr.ReadLine, "").Split(New Char() {"#"c})
             ' The header line is split on "#", and its third field must be "ktaisou". An empty file
             ' or a first line with fewer than two "#" has no third field, and is refused too.
             If SSplit.Length > 2 Then head = SSplit(2)
             '終了処理
-            If sw IsNot Nothing Then
+            If sr IsNot Nothing Then
                 ' The reader is closed before the header check, so an early exit does not leave
                 ' the file open.
-                sw.Close()
-                sw.Dispose()
+                sr.Close()
+                sr.Dispose()
             End If
             If head <> "ktaisou" Then
                 MessageBox.Show("ファイルが適合してません。ファイルを再確認してください。")
